@@ -25,7 +25,7 @@ Imports ElnetoInterfaceEngine
     ''' Registry key name and message names that Apply uses when it notifies the "AddEmailAddress"
     ''' module.
     ''' </summary>
-    Private Const m_oldHotkeyKeystroke As String = "OldHotkeyKeystroke"
+    Private Const m_oldHotkeyKeystroke As String = "OldKeystroke"
     Private Const m_msgRefreshHotkey As String = "RefreshHotkey"
     Private Const m_msgRefreshExplorerButton As String = "RefreshExplorerButton"
     Private Const m_msgRefreshInspectorButton As String = "RefreshInspectorButton"
@@ -652,7 +652,7 @@ ErrHandler:
                     End If
                     ' Dictionary.Add throws if two stored entries share both EntryId and StoreId.
                     ' LoadValues has no handler, so that exception reaches the caller.
-                    m_synchronizeFolderList.Add(folder.EntryId & ":" & folder.StoreId, folder)
+                    m_exclusionFolderList.Add(folder.EntryId & ":" & folder.StoreId, folder)
                     folder = Nothing
                 End If
             End If

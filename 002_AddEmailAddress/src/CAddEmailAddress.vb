@@ -63,8 +63,8 @@ Public Class CAddEmailAddress
     ''' </summary>
     Private m_majorVersion As String
     ''' <summary>
-    ''' The button handlers reset both counters to 0 after a run. m_addedNewCount is written only
-    ''' when at least one contact was to be added.
+    ''' The button handlers reset both counters to 0 after a run. ProcessEmail resets both before
+    ''' each item's lookup.
     ''' </summary>
     Private m_addedNewCount As Integer
     Private m_addedExistsCount As Integer
@@ -1133,9 +1133,10 @@ ErrHandler:
             contactInfo = New AddEmailAddress.AddEmailAddressShared.CContactInfo
             checkPoint = 17
             myFolder = GetContactFolder()
-            ' m_addedExistsCount is reset only when the address lookup succeeded. Otherwise it
-            ' keeps its previous value.
+            ' Both counters are reset only when the address lookup succeeded. Otherwise they keep
+            ' their previous values.
             m_addedExistsCount = 0 'AR31524
+            m_addedNewCount = 0
             ' emailFirstNames and emailAddress are parallel lists: entry i of one belongs with
             ' entry i of the other. namesToBeAdded and addressesToBeAdded stay parallel because
             ' both are added in the same branch. Example: 3 addresses, one already a contact,
@@ -1327,7 +1328,7 @@ ErrHandler:
     ''' Selection is read under Resume Next. If reading it raises, the variable stays Nothing and
     ''' the existing hooks are kept.
     ''' </summary>
-    Private Sub m_olExplorer_SelectionChange()
+    Private Sub m_olExplorer_SelectionChange() Handles m_olExplorer.SelectionChange
 
         Dim doWeKnowTheSelection As Outlook.Selection
 
@@ -1459,7 +1460,7 @@ ErrHandler:
     ''' <summary>
     ''' Maps ReplyAll to "ReplyToAll", the action name that ProcessClick compares.
     ''' </summary>
-    Private Sub m_olExplorerMailItem_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olExplorerMailItem_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olExplorerMailItem.ReplyAll
         Cancel = ProcessClick("MailItem", 0, "ReplyToAll", "Explorer")
     End Sub
 #End Region
@@ -1476,7 +1477,7 @@ ErrHandler:
 #End Region
 
 #Region "m_olExplorerPostItem_ReplyAll"
-    Private Sub m_olExplorerPostItem_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olExplorerPostItem_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olExplorerPostItem.ReplyAll
         Cancel = ProcessClick("PostItem", 0, "ReplyToAll", "Explorer")
     End Sub
 #End Region
@@ -1494,7 +1495,7 @@ ErrHandler:
 #End Region
 
 #Region "m_olExplorerMeetingItem_ReplyAll"
-    Private Sub m_olExplorerMeetingItem_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olExplorerMeetingItem_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olExplorerMeetingItem.ReplyAll
         Cancel = ProcessClick("MeetingItem", 0, "ReplyToAll", "Explorer")
     End Sub
 #End Region
@@ -1511,7 +1512,7 @@ ErrHandler:
 #End Region
 
 #Region "m_olExplorerReportItem_ReplyAll"
-    Private Sub m_olExplorerReportItem_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olExplorerReportItem_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olExplorerReportItem.ReplyAll
         Cancel = ProcessClick("ReportItem", 0, "ReplyToAll", "Explorer")
     End Sub
 #End Region
@@ -1939,61 +1940,61 @@ ErrHandler:
     ''' <summary>
     ''' ReplyAll is treated the same as Reply: it sets m_reply.
     ''' </summary>
-    Private Sub m_olMailItem1_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olMailItem1_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olMailItem1.ReplyAll
         Cancel = ProcessClick("MailItem", 1, "ReplyToAll")
     End Sub
 #End Region
 
 #Region "m_olMailItem2_ReplyAll"
-    Private Sub m_olMailItem2_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olMailItem2_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olMailItem2.ReplyAll
         Cancel = ProcessClick("MailItem", 2, "ReplyToAll")
     End Sub
 #End Region
 
 #Region "m_olMailItem3_ReplyAll"
-    Private Sub m_olMailItem3_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olMailItem3_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olMailItem3.ReplyAll
         Cancel = ProcessClick("MailItem", 3, "ReplyToAll")
     End Sub
 #End Region
 
 #Region "m_olMailItem4_ReplyAll"
-    Private Sub m_olMailItem4_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olMailItem4_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olMailItem4.ReplyAll
         Cancel = ProcessClick("MailItem", 4, "ReplyToAll")
     End Sub
 #End Region
 
 #Region "m_olMailItem5_ReplyAll"
-    Private Sub m_olMailItem5_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olMailItem5_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olMailItem5.ReplyAll
         Cancel = ProcessClick("MailItem", 5, "ReplyToAll")
     End Sub
 #End Region
 
 #Region "m_olMailItem6_ReplyAll"
-    Private Sub m_olMailItem6_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olMailItem6_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olMailItem6.ReplyAll
         Cancel = ProcessClick("MailItem", 6, "ReplyToAll")
     End Sub
 #End Region
 
 #Region "m_olMailItem7_ReplyAll"
-    Private Sub m_olMailItem7_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olMailItem7_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olMailItem7.ReplyAll
         Cancel = ProcessClick("MailItem", 7, "ReplyToAll")
     End Sub
 #End Region
 
 #Region "m_olMailItem8_ReplyAll"
-    Private Sub m_olMailItem8_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olMailItem8_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olMailItem8.ReplyAll
         Cancel = ProcessClick("MailItem", 8, "ReplyToAll")
     End Sub
 #End Region
 
 #Region "m_olMailItem9_ReplyAll"
-    Private Sub m_olMailItem9_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olMailItem9_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olMailItem9.ReplyAll
         Cancel = ProcessClick("MailItem", 9, "ReplyToAll")
     End Sub
 #End Region
 
 #Region "m_olMailItem10_ReplyAll"
-    Private Sub m_olMailItem10_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olMailItem10_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olMailItem10.ReplyAll
         Cancel = ProcessClick("MailItem", 10, "ReplyToAll")
     End Sub
 #End Region
@@ -2342,61 +2343,61 @@ ErrHandler:
 #End Region
 
 #Region "m_olPostItem1_ReplyAll"
-    Private Sub m_olPostItem1_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olPostItem1_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olPostItem1.ReplyAll
         Cancel = ProcessClick("PostItem", 1, "ReplyToAll")
     End Sub
 #End Region
 
 #Region "m_olPostItem2_ReplyAll"
-    Private Sub m_olPostItem2_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olPostItem2_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olPostItem2.ReplyAll
         Cancel = ProcessClick("PostItem", 2, "ReplyToAll")
     End Sub
 #End Region
 
 #Region "m_olPostItem3_ReplyAll"
-    Private Sub m_olPostItem3_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olPostItem3_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olPostItem3.ReplyAll
         Cancel = ProcessClick("PostItem", 3, "ReplyToAll")
     End Sub
 #End Region
 
 #Region "m_olPostItem4_ReplyAll"
-    Private Sub m_olPostItem4_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olPostItem4_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olPostItem4.ReplyAll
         Cancel = ProcessClick("PostItem", 4, "ReplyToAll")
     End Sub
 #End Region
 
 #Region "m_olPostItem5_ReplyAll"
-    Private Sub m_olPostItem5_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olPostItem5_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olPostItem5.ReplyAll
         Cancel = ProcessClick("PostItem", 5, "ReplyToAll")
     End Sub
 #End Region
 
 #Region "m_olPostItem6_ReplyAll"
-    Private Sub m_olPostItem6_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olPostItem6_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olPostItem6.ReplyAll
         Cancel = ProcessClick("PostItem", 6, "ReplyToAll")
     End Sub
 #End Region
 
 #Region "m_olPostItem7_ReplyAll"
-    Private Sub m_olPostItem7_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olPostItem7_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olPostItem7.ReplyAll
         Cancel = ProcessClick("PostItem", 7, "ReplyToAll")
     End Sub
 #End Region
 
 #Region "m_olPostItem8_ReplyAll"
-    Private Sub m_olPostItem8_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olPostItem8_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olPostItem8.ReplyAll
         Cancel = ProcessClick("PostItem", 8, "ReplyToAll")
     End Sub
 #End Region
 
 #Region "m_olPostItem9_ReplyAll"
-    Private Sub m_olPostItem9_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olPostItem9_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olPostItem9.ReplyAll
         Cancel = ProcessClick("PostItem", 9, "ReplyToAll")
     End Sub
 #End Region
 
 #Region "m_olPostItem10_ReplyAll"
-    Private Sub m_olPostItem10_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olPostItem10_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olPostItem10.ReplyAll
         Cancel = ProcessClick("PostItem", 10, "ReplyToAll")
     End Sub
 #End Region
@@ -2742,61 +2743,61 @@ ErrHandler:
 #End Region
 
 #Region "m_olMeetingItem1_ReplyAll"
-    Private Sub m_olMeetingItem1_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olMeetingItem1_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olMeetingItem1.ReplyAll
         Cancel = ProcessClick("MeetingItem", 1, "ReplyToAll")
     End Sub
 #End Region
 
 #Region "m_olMeetingItem2_ReplyAll"
-    Private Sub m_olMeetingItem2_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olMeetingItem2_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olMeetingItem2.ReplyAll
         Cancel = ProcessClick("MeetingItem", 2, "ReplyToAll")
     End Sub
 #End Region
 
 #Region "m_olMeetingItem3_ReplyAll"
-    Private Sub m_olMeetingItem3_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olMeetingItem3_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olMeetingItem3.ReplyAll
         Cancel = ProcessClick("MeetingItem", 3, "ReplyToAll")
     End Sub
 #End Region
 
 #Region "m_olMeetingItem4_ReplyAll"
-    Private Sub m_olMeetingItem4_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olMeetingItem4_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olMeetingItem4.ReplyAll
         Cancel = ProcessClick("MeetingItem", 4, "ReplyToAll")
     End Sub
 #End Region
 
 #Region "m_olMeetingItem5_ReplyAll"
-    Private Sub m_olMeetingItem5_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olMeetingItem5_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olMeetingItem5.ReplyAll
         Cancel = ProcessClick("MeetingItem", 5, "ReplyToAll")
     End Sub
 #End Region
 
 #Region "m_olMeetingItem6_ReplyAll"
-    Private Sub m_olMeetingItem6_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olMeetingItem6_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olMeetingItem6.ReplyAll
         Cancel = ProcessClick("MeetingItem", 6, "ReplyToAll")
     End Sub
 #End Region
 
 #Region "m_olMeetingItem7_ReplyAll"
-    Private Sub m_olMeetingItem7_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olMeetingItem7_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olMeetingItem7.ReplyAll
         Cancel = ProcessClick("MeetingItem", 7, "ReplyToAll")
     End Sub
 #End Region
 
 #Region "m_olMeetingItem8_ReplyAll"
-    Private Sub m_olMeetingItem8_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olMeetingItem8_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olMeetingItem8.ReplyAll
         Cancel = ProcessClick("MeetingItem", 8, "ReplyToAll")
     End Sub
 #End Region
 
 #Region "m_olMeetingItem9_ReplyAll"
-    Private Sub m_olMeetingItem9_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olMeetingItem9_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olMeetingItem9.ReplyAll
         Cancel = ProcessClick("MeetingItem", 9, "ReplyToAll")
     End Sub
 #End Region
 
 #Region "m_olMeetingItem10_ReplyAll"
-    Private Sub m_olMeetingItem10_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olMeetingItem10_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olMeetingItem10.ReplyAll
         Cancel = ProcessClick("MeetingItem", 10, "ReplyToAll")
     End Sub
 #End Region
@@ -3140,61 +3141,61 @@ ErrHandler:
 #End Region
 
 #Region "m_olReportItem1_ReplyAll"
-    Private Sub m_olReportItem1_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olReportItem1_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olReportItem1.ReplyAll
         Cancel = ProcessClick("ReportItem", 1, "ReplyToAll")
     End Sub
 #End Region
 
 #Region "m_olReportItem2_ReplyAll"
-    Private Sub m_olReportItem2_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olReportItem2_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olReportItem2.ReplyAll
         Cancel = ProcessClick("ReportItem", 2, "ReplyToAll")
     End Sub
 #End Region
 
 #Region "m_olReportItem3_ReplyAll"
-    Private Sub m_olReportItem3_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olReportItem3_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olReportItem3.ReplyAll
         Cancel = ProcessClick("ReportItem", 3, "ReplyToAll")
     End Sub
 #End Region
 
 #Region "m_olReportItem4_ReplyAll"
-    Private Sub m_olReportItem4_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olReportItem4_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olReportItem4.ReplyAll
         Cancel = ProcessClick("ReportItem", 4, "ReplyToAll")
     End Sub
 #End Region
 
 #Region "m_olReportItem5_ReplyAll"
-    Private Sub m_olReportItem5_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olReportItem5_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olReportItem5.ReplyAll
         Cancel = ProcessClick("ReportItem", 5, "ReplyToAll")
     End Sub
 #End Region
 
 #Region "m_olReportItem6_ReplyAll"
-    Private Sub m_olReportItem6_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olReportItem6_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olReportItem6.ReplyAll
         Cancel = ProcessClick("ReportItem", 6, "ReplyToAll")
     End Sub
 #End Region
 
 #Region "m_olReportItem7_ReplyAll"
-    Private Sub m_olReportItem7_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olReportItem7_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olReportItem7.ReplyAll
         Cancel = ProcessClick("ReportItem", 7, "ReplyToAll")
     End Sub
 #End Region
 
 #Region "m_olReportItem8_ReplyAll"
-    Private Sub m_olReportItem8_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olReportItem8_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olReportItem8.ReplyAll
         Cancel = ProcessClick("ReportItem", 8, "ReplyToAll")
     End Sub
 #End Region
 
 #Region "m_olReportItem9_ReplyAll"
-    Private Sub m_olReportItem9_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olReportItem9_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olReportItem9.ReplyAll
         Cancel = ProcessClick("ReportItem", 9, "ReplyToAll")
     End Sub
 #End Region
 
 #Region "m_olReportItem10_ReplyAll"
-    Private Sub m_olReportItem10_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean)
+    Private Sub m_olReportItem10_ReplyAll(ByVal Response As Object, ByRef Cancel As Boolean) Handles m_olReportItem10.ReplyAll
         Cancel = ProcessClick("ReportItem", 10, "ReplyToAll")
     End Sub
 #End Region
