@@ -423,9 +423,9 @@ Namespace C1.Win.C1FlexGrid.Classic
         End Sub
 
         ''' <summary>Pushes a cell edit in progress into the cell, so that reading sees what was typed
-        ''' or picked.</summary>
+        ''' or picked (Mono does not mark a cell dirty while text is typed, so any edit is pushed).</summary>
         Private Sub CommitPendingEdit()
-            If IsCurrentCellDirty Then CommitEdit(DataGridViewDataErrorContexts.Commit)
+            If IsCurrentCellInEditMode OrElse IsCurrentCellDirty Then CommitEdit(DataGridViewDataErrorContexts.Commit)
         End Sub
 
         Private Sub EndEditIfAny()
@@ -605,6 +605,8 @@ Namespace C1.Win.C1FlexGrid.Classic
         Private m_rowIndex As Integer
         Private m_valueChanged As Boolean
         Private m_settingUp As Boolean
+        Private m_originalValue As String = ""
+        Private m_userChanged As Boolean
 
         Public Sub New()
             MyBase.New()
@@ -629,11 +631,13 @@ Namespace C1.Win.C1FlexGrid.Classic
         End Sub
 
         Private Sub ShowValue(value As String)
+            m_originalValue = value
+            m_userChanged = False
             Dim i As Integer = Items.IndexOf(value)
             If DropDownStyle = ComboBoxStyle.DropDownList Then
                 SelectedIndex = i
             Else
-                If i >= 0 Then SelectedIndex = i
+                If SelectedIndex <> i Then SelectedIndex = i
                 Text = value
             End If
         End Sub
@@ -641,6 +645,7 @@ Namespace C1.Win.C1FlexGrid.Classic
         Private Sub NotifyChange()
             If m_settingUp Then Return
             m_valueChanged = True
+            m_userChanged = True
             If m_grid IsNot Nothing Then m_grid.NotifyCurrentCellDirty(True)
         End Sub
 
@@ -670,9 +675,11 @@ Namespace C1.Win.C1FlexGrid.Classic
             End Set
         End Property
 
+        ''' <summary>The text picked or typed; the cell's own value while nothing was changed (so a
+        ''' value that is not a choice survives a pick-only drop-down).</summary>
         Public Property EditingControlFormattedValue As Object Implements IDataGridViewEditingControl.EditingControlFormattedValue
             Get
-                Return Text
+                Return If(m_userChanged, Text, m_originalValue)
             End Get
             Set(value As Object)
                 m_settingUp = True
@@ -727,7 +734,7 @@ Namespace C1.Win.C1FlexGrid.Classic
         End Function
 
         Public Function GetEditingControlFormattedValue(context As DataGridViewDataErrorContexts) As Object Implements IDataGridViewEditingControl.GetEditingControlFormattedValue
-            Return Text
+            Return EditingControlFormattedValue
         End Function
 
         Public Sub PrepareEditingControlForEdit(selectAll As Boolean) Implements IDataGridViewEditingControl.PrepareEditingControlForEdit
