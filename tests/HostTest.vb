@@ -96,7 +96,8 @@ End Class
 ''' <summary>
 ''' Answers the modal dialogs that open while it lives, in order, from a WinForms timer (it ticks
 ''' inside ShowDialog's loop), and keeps each dialog's description; a dialog beyond the answers
-''' given is closed.
+''' given is closed. An answer runs after the tick, so it may open a dialog of its own, which the
+''' next answer meets.
 ''' </summary>
 Public Class Answers
     Implements IDisposable
@@ -118,7 +119,8 @@ Public Class Answers
         If form Is Nothing OrElse form Is m_last Then Return
         m_last = form
         Seen.Add(Host.DialogAnswerer.Describe(form))
-        If m_answers.Count = 0 Then form.Close() Else m_answers.Dequeue()(form)
+        Dim answer As Action(Of Form) = If(m_answers.Count = 0, Sub(f) f.Close(), m_answers.Dequeue())
+        form.BeginInvoke(answer, form)
     End Sub
 
     ''' <summary>All that the dialogs showed and the commands printed.</summary>

@@ -25,15 +25,11 @@ Public Class DialogAnswerer
             Return
         End If
         m_seen(form) += 1
-        If m_seen(form) = 2 Then
-            Dim button As IButtonControl = If(form.AcceptButton, OkButton(form))
-            If button IsNot Nothing Then
-                m_write("  answered: " & CType(button, Control).Text.Replace("&", ""))
-                button.PerformClick()
-                Return
-            End If
-        End If
-        If m_seen(form) >= 2 AndAlso m_seen(form) Mod 10 = 2 Then
+        Dim button As IButtonControl = If(form.AcceptButton, OkButton(form))
+        If m_seen(form) = 2 AndAlso button IsNot Nothing Then
+            m_write("  answered: " & CType(button, Control).Text.Replace("&", ""))
+            button.PerformClick()
+        ElseIf m_seen(form) Mod 10 = 2 Then
             m_write("  answered: closed")
             form.Close()
         End If

@@ -95,7 +95,6 @@ Public Class Engine
         Say(theModule, "registered the hotkey " & YSUtil_GetHotkeyDisplayText(theHotkey))
         Return 0
     End Function
-
     ''' <summary>Removes the module's hotkey equal to theHotkey; Nothing removes none.</summary>
     Public Function YSRemoveHotkey(ByVal theModule As Object, ByVal theHotkey As HookLibrary.KeyStroke) As Integer Implements IEngineAPI.YSRemoveHotkey
         If theHotkey IsNot Nothing AndAlso Hotkeys.RemoveAll(Function(h) h.Key Is theModule AndAlso h.Value.Equals(theHotkey)) > 0 Then
@@ -103,27 +102,21 @@ Public Class Engine
         End If
         Return 0
     End Function
-
     Public Function YSAddButtonExplorer(ByVal theModule As Object, ByVal buttonId As Integer, ByVal faceId As Integer, ByVal caption As String, ByVal beginGroup As Boolean, ByVal explorer As Object, ByVal tag As String, ByVal parameter As String) As Integer Implements IEngineAPI.YSAddButtonExplorer
         Return AddControl(theModule, buttonId, caption, False, If(explorer, olApp.ActiveExplorer()))
     End Function
-
     Public Function YSRemoveButtonExplorer(ByVal theModule As Object, ByVal caption As String) As Integer Implements IEngineAPI.YSRemoveButtonExplorer
         Return RemoveButtons(theModule, caption, GetType(Outlook.Explorer))
     End Function
-
     Public Function YSAddButtonInspector(ByVal theModule As Object, ByVal buttonId As Integer, ByVal faceId As Integer, ByVal caption As String, ByVal beginGroup As Boolean, ByVal inspector As Object, ByVal tag As String, ByVal parameter As String) As Integer Implements IEngineAPI.YSAddButtonInspector
         Return AddControl(theModule, buttonId, caption, False, inspector)
     End Function
-
     Public Function YSRemoveButtonInspector(ByVal theModule As Object, ByVal caption As String) As Integer Implements IEngineAPI.YSRemoveButtonInspector
         Return RemoveButtons(theModule, caption, GetType(Outlook.Inspector))
     End Function
-
     Public Function YSAddMenuInspector(ByVal theModule As Object, ByVal menuId As Integer, ByVal faceId As Integer, ByVal caption As String, ByVal description As String, ByVal inspector As Object, ByVal shortcutText As String, ByVal tag As String, ByVal parameter As String) As Integer Implements IEngineAPI.YSAddMenuInspector
         Return AddControl(theModule, menuId, caption, True, inspector)
     End Function
-
     ''' <summary>ItemSend (any item), or ItemAdd on the folder with these ids; once per module and event.</summary>
     Public Function YSSubscribeToItemEvent(ByVal theModule As Object, ByVal eventSelector As EventSelectors.EventSelectorType, ByVal folderEntryId As String, ByVal folderStoreId As String) As Integer Implements IEngineAPI.YSSubscribeToItemEvent
         Dim key As String = "ItemSend", what As String = "ItemSend"
@@ -144,7 +137,6 @@ Public Class Engine
         Say(theModule, "subscribed to " & what)
         Return 0
     End Function
-
     ''' <summary>Deletes the default folder's items of that subject; returns how many.</summary>
     Public Function YSDeleteFromOutlookFolder(ByVal folderType As Outlook.OlDefaultFolders, ByVal subject As String) As Integer Implements IEngineAPI.YSDeleteFromOutlookFolder
         Dim folder As Outlook.MAPIFolder = olApp.Session.GetDefaultFolder(folderType)
@@ -153,7 +145,6 @@ Public Class Engine
         RaiseEvent Said("engine: deleted " & doomed.Count & " item(s) """ & subject & """ from " & folder.FolderPath)
         Return doomed.Count
     End Function
-
     ''' <summary>Nothing when no folder has these ids (GetFolderFromID raises then).</summary>
     Public Function YSGetFolder(ByVal entryId As String, ByVal storeId As String) As Outlook.MAPIFolder Implements IEngineAPI.YSGetFolder
         Try
@@ -162,11 +153,9 @@ Public Class Engine
             Return Nothing
         End Try
     End Function
-
     Public Function YSFolderPath(ByVal folder As Outlook.MAPIFolder) As String Implements IEngineAPI.YSFolderPath
         Return folder.FolderPath
     End Function
-
     ''' <summary>The answer of the module whose RegistryName fits; "" when none does.</summary>
     Public Function YSSendMessageToModule(ByVal registryName As String, ByVal theMessage As String) As String Implements IEngineAPI.YSSendMessageToModule
         Dim target As IModuleAPI = Modules.Find(Function(m) String.Equals(m.RegistryName, registryName, StringComparison.OrdinalIgnoreCase))
@@ -183,31 +172,26 @@ Public Class Engine
             RouteItemEvent(s.Key, EventSelectors.EventSelectorType.ItemSend, item, cancel, item.Parent)
         Next
     End Sub
-
     Private Sub OnItemAdd(ByVal folder As Outlook.MAPIFolder, ByVal item As Object)
         For Each s In m_subscriptions.Where(Function(x) x.Value = "ItemAdd " & folder.EntryID).ToList()
             RouteItemEvent(s.Key, EventSelectors.EventSelectorType.ItemAdd, item, False, folder)
         Next
     End Sub
-
     Private Sub RouteItemEvent(ByVal target As IModuleAPI, ByVal selector As EventSelectors.EventSelectorType, ByVal item As Object, ByRef cancel As Boolean, ByVal folder As Outlook.MAPIFolder)
         Dim result As Integer = target.YSItemEvent(selector, item, cancel, folder.EntryID, folder.StoreID)
         Say(target, "YSItemEvent(" & selector.ToString() & ") returned " & result & If(cancel, ", cancel", ""))
     End Sub
-
     Private Function AddControl(ByVal theModule As Object, ByVal id As Integer, ByVal caption As String, ByVal isMenu As Boolean, ByVal window As Object) As Integer
         If Controls.Any(Function(c) c.Owner Is theModule AndAlso c.Window Is window AndAlso c.IsMenu = isMenu AndAlso c.Caption = caption) Then Return 0
         Controls.Add(New ModuleControl With {.Owner = theModule, .Id = id, .Caption = caption, .IsMenu = isMenu, .Window = window})
         Say(theModule, "added the " & If(isMenu, "menu", "button") & " """ & caption & """ (id " & id & ") to " & WindowText(window))
         Return 0
     End Function
-
     Private Function RemoveButtons(ByVal theModule As Object, ByVal caption As String, ByVal windowType As Type) As Integer
         Dim removed As Integer = Controls.RemoveAll(Function(c) c.Owner Is theModule AndAlso Not c.IsMenu AndAlso c.Caption = caption AndAlso windowType.IsInstanceOfType(c.Window))
         If removed > 0 Then Say(theModule, "removed " & removed & " button(s) """ & caption & """ from " & windowType.Name.ToLowerInvariant() & "s")
         Return 0
     End Function
-
     Private Sub Say(ByVal theModule As Object, ByVal text As String)
         RaiseEvent Said("engine: " & CType(theModule, IModuleAPI).RegistryName & " " & text)
     End Sub
