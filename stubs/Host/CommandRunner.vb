@@ -9,10 +9,8 @@ Public Class CommandRunner
     Private ReadOnly m_out As New Text.StringBuilder
     Public ReadOnly Property Engine As Engine
     Public ReadOnly Property App As Outlook.Application
-    ''' <summary>The explorer that Start opened.</summary>
-    Public Property Explorer As Outlook.Explorer
-    ''' <summary>True after "quit".</summary>
-    Public Property Quit As Boolean
+    Public Property Explorer As Outlook.Explorer ' opened by Start
+    Public Property Quit As Boolean ' set by "quit"
 
     ''' <summary>answerDialogs: print and answer the modal dialogs (see DialogAnswerer).</summary>
     Public Sub New(ByVal engine As Engine, ByVal answerDialogs As Boolean)
@@ -53,7 +51,6 @@ Public Class CommandRunner
     Private Sub Print(ByVal text As String)
         m_out.AppendLine(text)
     End Sub
-
     Private Sub Run(ByVal line As String)
         Dim verb As String = line.Split(" "c)(0).ToLowerInvariant()
         Dim parts() As String = line.Substring(verb.Length).Split("|"c)
@@ -113,12 +110,8 @@ Public Class CommandRunner
                 Engine.OpenInspector(item)
                 Print("inspector opened on a new " & ItemText(item))
             Case "reply", "replyall", "forward"
-                Dim item As Outlook.MessageItem = Nothing
-                If TypeOf App.ActiveWindow() Is Outlook.Inspector Then
-                    item = App.ActiveInspector().CurrentItem
-                ElseIf Explorer.Selection.Count > 0 Then
-                    item = TryCast(Explorer.Selection(1), Outlook.MessageItem)
-                End If
+                Dim item As Outlook.MessageItem = If(TypeOf App.ActiveWindow() Is Outlook.Inspector, App.ActiveInspector().CurrentItem,
+                                                     If(Explorer.Selection.Count > 0, TryCast(Explorer.Selection(1), Outlook.MessageItem), Nothing))
                 If item Is Nothing Then Throw New InvalidOperationException("no message in front or selected")
                 Dim response As Outlook.MailItem = If(verb = "reply", item.DoReply(), If(verb = "replyall", item.DoReplyAll(), item.DoForward()))
                 If response Is Nothing Then Print(verb & " cancelled") : Return
@@ -189,11 +182,8 @@ Public Class CommandRunner
         If TypeOf item Is Outlook.MessageItem Then
             text &= " """ & item.Subject & """"
             If item.Sender IsNot Nothing Then text &= " from " & Address(item.Sender.Name, item.Sender.Address)
-            Dim names As New List(Of String)
-            For i As Integer = 1 To item.Recipients.Count
-                names.Add(Address(item.Recipients(i).Name, item.Recipients(i).Address))
-            Next
-            If names.Count > 0 Then text &= " to " & String.Join("; ", names)
+            Dim names As IEnumerable(Of String) = Enumerable.Range(1, item.Recipients.Count).Select(Function(i) Address(item.Recipients(i).Name, item.Recipients(i).Address))
+            If names.Any() Then text &= " to " & String.Join("; ", names)
         ElseIf TypeOf item Is Outlook.ContactItem Then
             text &= " " & item.FullName & " <" & String.Join("; ", New String() {item.Email1Address, item.Email2Address, item.Email3Address}.Where(Function(a) a <> "")) & ">"
         End If

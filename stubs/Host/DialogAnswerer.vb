@@ -28,18 +28,17 @@ Public Class DialogAnswerer
         Dim button As IButtonControl = If(form.AcceptButton, OkButton(form))
         If m_seen(form) = 2 AndAlso button IsNot Nothing Then
             m_write("  answered: " & CType(button, Control).Text.Replace("&", ""))
-            button.PerformClick()
+            form.BeginInvoke(New Action(AddressOf button.PerformClick)) ' after this tick: a timer waits for its own Tick to end
         ElseIf m_seen(form) Mod 10 = 2 Then
             m_write("  answered: closed")
-            form.Close()
+            form.BeginInvoke(New Action(AddressOf form.Close))
         End If
     End Sub
 
     Private Shared Function OkButton(ByVal parent As Control) As Button
         For Each c As Control In parent.Controls
-            If TypeOf c Is Button AndAlso c.Visible AndAlso c.Enabled AndAlso (CType(c, Button).DialogResult = DialogResult.OK OrElse c.Text.Replace("&", "").Trim().ToUpperInvariant() = "OK") Then Return CType(c, Button)
-            Dim inner As Button = OkButton(c)
-            If inner IsNot Nothing Then Return inner
+            If TypeOf c Is Button AndAlso c.Visible AndAlso c.Enabled AndAlso (CType(c, Button).DialogResult = DialogResult.OK OrElse c.Text.Replace("&", "").Trim().ToUpperInvariant() = "OK") Then Return c
+            If OkButton(c) IsNot Nothing Then Return OkButton(c)
         Next
         Return Nothing
     End Function
@@ -65,7 +64,7 @@ Public Class DialogAnswerer
                 For Each entry As Object In CType(c, ListBox).Items : lines.Add("  - " & CType(c, ListBox).GetItemText(entry)) : Next
             ElseIf TypeOf c Is DataGridView Then
                 For Each row As DataGridViewRow In CType(c, DataGridView).Rows
-                    If Not row.IsNewRow Then lines.Add("  | " & String.Join(" | ", row.Cells.Cast(Of DataGridViewCell)().Select(Function(cell) CStr(If(cell.FormattedValue, "")))))
+                    If Not row.IsNewRow Then lines.Add("  | " & String.Join(" | ", row.Cells.Cast(Of DataGridViewCell)().Select(Function(cell) CStr(If(cell.Value, "")))))
                 Next
             ElseIf (TypeOf c Is Label OrElse TypeOf c Is TextBoxBase OrElse TypeOf c Is ComboBox) AndAlso c.Text.Trim() <> "" Then
                 lines.Add("  " & c.Text.Trim())

@@ -29,7 +29,6 @@ Public Class Engine
     End Sub
 
     ' ---- what the host does to modules ----
-
     ''' <summary>Creates a module by its ProgId and starts it with this engine.</summary>
     Public Function LoadModule(ByVal progId As String) As IModuleAPI
         Dim theModule As IModuleAPI = CType(CreateObject(progId), IModuleAPI)
@@ -37,14 +36,12 @@ Public Class Engine
         theModule.YSStartup(Me)
         Return theModule
     End Function
-
     ''' <summary>Opens an explorer on the folder, in front, and tells every module.</summary>
     Public Function OpenExplorer(ByVal folder As Outlook.MAPIFolder) As Outlook.Explorer
         Dim explorer As Outlook.Explorer = folder.GetExplorer()
         For Each m As IModuleAPI In Modules.ToList() : m.YSExplorerOpen(explorer) : Next
         Return explorer
     End Function
-
     ''' <summary>Shows the item's inspector in front and tells every module.</summary>
     Public Function OpenInspector(ByVal item As Outlook.MessageItem) As Outlook.Inspector
         Dim inspector As Outlook.Inspector = item.GetInspector
@@ -52,13 +49,11 @@ Public Class Engine
         For Each m As IModuleAPI In Modules.ToList() : m.YSInspectorOpen(inspector) : Next
         Return inspector
     End Function
-
     ''' <summary>After an inspector's window closed: its buttons and menus go, and every module is told.</summary>
     Public Sub InspectorClosed(ByVal inspector As Outlook.Inspector)
         Controls.RemoveAll(Function(c) c.Window Is inspector)
         For Each m As IModuleAPI In Modules.ToList() : m.YSInspectorClose(inspector) : Next
     End Sub
-
     ''' <summary>Clicks a module's button (or menu) on the window in front (the first one when caption is ""); Nothing when there is none.</summary>
     Public Function Click(ByVal caption As String, ByVal isMenu As Boolean) As ModuleControl
         Dim window As Object = olApp.ActiveWindow()
@@ -68,19 +63,16 @@ Public Class Engine
         If isMenu Then found.Owner.YSMenuAction(found.Id, False) Else found.Owner.YSButtonAction(found.Id, False)
         Return found
     End Function
-
     ''' <summary>A key press: YSHotkeyAction of each module that registered the key; returns how many did.</summary>
     Public Function PressKey(ByVal keystroke As HookLibrary.KeyStroke) As Integer
         Dim owners As List(Of IModuleAPI) = Hotkeys.Where(Function(h) h.Value.Equals(keystroke)).Select(Function(h) h.Key).Distinct().ToList()
         For Each m As IModuleAPI In owners : m.YSHotkeyAction(keystroke) : Next
         Return owners.Count
     End Function
-
     Public Sub Shutdown()
         For Each m As IModuleAPI In Modules.ToList() : m.YSShutdown() : Next
         Modules.Clear()
     End Sub
-
     Public Shared Function WindowText(ByVal window As Object) As String
         If TypeOf window Is Outlook.Explorer Then Return "the explorer on " & window.CurrentFolder.FolderPath
         If TypeOf window Is Outlook.Inspector Then Return "the inspector of """ & window.CurrentItem.Subject & """"
@@ -88,7 +80,6 @@ Public Class Engine
     End Function
 
     ' ---- IEngineAPI: what modules call ----
-
     Public Function YSAddHotkey(ByVal theModule As Object, ByVal theHotkey As HookLibrary.KeyStroke) As Integer Implements IEngineAPI.YSAddHotkey
         If theHotkey Is Nothing OrElse Hotkeys.Any(Function(h) h.Key Is theModule AndAlso h.Value.Equals(theHotkey)) Then Return 0
         Hotkeys.Add(New KeyValuePair(Of IModuleAPI, HookLibrary.KeyStroke)(theModule, theHotkey))
@@ -166,7 +157,6 @@ Public Class Engine
     End Function
 
     ' ---- routing ----
-
     Private Sub OnItemSend(ByVal item As Object, ByRef cancel As Boolean)
         For Each s In m_subscriptions.Where(Function(x) x.Value = "ItemSend").ToList()
             RouteItemEvent(s.Key, EventSelectors.EventSelectorType.ItemSend, item, cancel, item.Parent)

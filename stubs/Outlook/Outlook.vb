@@ -185,9 +185,13 @@ Namespace Microsoft.Office.Interop.Outlook
             Return result
         End Function
 
+        ''' <summary>
+        ''' The next entry id. Ids are numbered in the order things are made, so a store filled the
+        ''' same way gets the same ids in every run, as a real store keeps them.
+        ''' </summary>
         Friend Function NewId() As String
             m_lastId += 1
-            Return "00000000" & m_lastId.ToString("X8") & Guid.NewGuid().ToString("N").ToUpperInvariant()
+            Return "0000000038A1BB1005E5101AA1BB08002B2A56C2" & m_lastId.ToString("X8")
         End Function
     End Class
 
