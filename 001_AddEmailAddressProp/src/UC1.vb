@@ -304,27 +304,27 @@ Imports ElnetoInterfaceEngine
         oApp = Nothing
     End Sub
 
-    Private Sub frmAdvancedOptions_MouseMove(ByRef Button As Short, ByRef Shift As Short, ByRef X As Single, ByRef Y As Single)
+    Private Sub frmAdvancedOptions_MouseMove(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles frmAdvancedOptions.MouseMove
         HandleMouseMove(frmAdvancedOptions.Name)
     End Sub
 
-    Private Sub frmFoldersToCheck_MouseMove(ByRef Button As Short, ByRef Shift As Short, ByRef X As Single, ByRef Y As Single)
+    Private Sub frmFoldersToCheck_MouseMove(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles frmFoldersToCheck.MouseMove
         HandleMouseMove(frmFoldersToCheck.Name)
     End Sub
 
-    Private Sub frmFolderToStore_MouseMove(ByRef Button As Short, ByRef Shift As Short, ByRef X As Single, ByRef Y As Single)
+    Private Sub frmFolderToStore_MouseMove(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles frmFolderToStore.MouseMove
         HandleMouseMove(frmFolderToStore.Name)
     End Sub
 
-    Private Sub frmScanNowFolders_MouseMove(ByRef Button As Short, ByRef Shift As Short, ByRef X As Single, ByRef Y As Single)
+    Private Sub frmScanNowFolders_MouseMove(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles frmScanNowFolders.MouseMove
         HandleMouseMove(frmScanNowFolders.Name)
     End Sub
 
-    Private Sub frmScanNowProgress_MouseMove(ByRef Button As Short, ByRef Shift As Short, ByRef X As Single, ByRef Y As Single)
+    Private Sub frmScanNowProgress_MouseMove(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles frmScanNowProgress.MouseMove
         HandleMouseMove(frmScanNowProgress.Name)
     End Sub
 
-    Private Sub frmWhenToScan_MouseMove(ByRef Button As Short, ByRef Shift As Short, ByRef X As Single, ByRef Y As Single)
+    Private Sub frmWhenToScan_MouseMove(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles frmWhenToScan.MouseMove
         HandleMouseMove(frmWhenToScan.Name)
     End Sub
 
@@ -1100,7 +1100,7 @@ ErrHandler:
         HandleMouseMove(Me.cmdStoreContactsFolder.Name)
     End Sub
 
-    Private Sub cboDefaultCategory_MouseMove(ByRef Button As Short, ByRef Shift As Short, ByRef X As Single, ByRef Y As Single)
+    Private Sub cboDefaultCategory_MouseMove(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles cboDefaultCategory.MouseMove
         HandleMouseMove(Me.cboDefaultCategory.Name)
     End Sub
 

@@ -4,7 +4,7 @@ Option Explicit On
 ' Stand-in for ComponentOne's C1.Win.C1Input (C1Button, C1TextBox and the VisualStyle enum).
 ' C1Button is a plain WinForms Button and C1TextBox a plain TextBox; Click, MouseMove, TextChanged
 ' and the rest come from those. The visual settings (VisualStyle, VisualStyleBaseStyle,
-' BorderColor) are kept but change nothing on screen.
+' BorderColor) are accepted and ignored.
 
 Imports System.ComponentModel
 Imports System.Drawing
@@ -12,17 +12,9 @@ Imports System.Windows.Forms
 
 Namespace C1.Win.C1Input
 
-    ''' <summary>Colour scheme of the C1Input controls; kept only.</summary>
+    ''' <summary>Colour scheme; ignored.</summary>
     Public Enum VisualStyle
-        Custom = 0
-        System
         Office2007Blue
-        Office2007Black
-        Office2007Silver
-        Office2010Blue
-        Office2010Black
-        Office2010Silver
-        Windows7
     End Enum
 
     ''' <summary>Push button: a WinForms Button.</summary>
@@ -30,29 +22,27 @@ Namespace C1.Win.C1Input
         Inherits Button
         Implements ISupportInitialize
 
-        Private m_initializing As Boolean
-
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
-            m_initializing = True
         End Sub
 
         Public Sub EndInit() Implements ISupportInitialize.EndInit
-            m_initializing = False
         End Sub
 
-        ''' <summary>True between BeginInit and EndInit.</summary>
-        <Browsable(False)>
-        Public ReadOnly Property IsInitializing As Boolean
-            Get
-                Return m_initializing
-            End Get
-        End Property
+        Public Property VisualStyle As VisualStyle
+        Public Property VisualStyleBaseStyle As VisualStyle
 
-        ''' <summary>Colour scheme; kept only.</summary>
-        Public Property VisualStyle As VisualStyle = VisualStyle.Custom
-
-        ''' <summary>Base colour scheme; kept only.</summary>
-        Public Property VisualStyleBaseStyle As VisualStyle = VisualStyle.Custom
+        ''' <summary>
+        ''' The Click handlers run before the form takes the button's DialogResult, as on .NET:
+        ''' Mono closes a modal form the moment its DialogResult is set.
+        ''' </summary>
+        Protected Overrides Sub OnClick(ByVal e As EventArgs)
+            Dim result As Windows.Forms.DialogResult = DialogResult
+            DialogResult = Windows.Forms.DialogResult.None
+            MyBase.OnClick(e)
+            DialogResult = result
+            Dim form As Form = FindForm()
+            If result <> Windows.Forms.DialogResult.None AndAlso form IsNot Nothing AndAlso form.Visible Then form.DialogResult = result
+        End Sub
     End Class
 
     ''' <summary>Text box: a WinForms TextBox.</summary>
@@ -60,43 +50,15 @@ Namespace C1.Win.C1Input
         Inherits TextBox
         Implements ISupportInitialize
 
-        Private m_initializing As Boolean
-
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
-            m_initializing = True
         End Sub
 
         Public Sub EndInit() Implements ISupportInitialize.EndInit
-            m_initializing = False
         End Sub
 
-        ''' <summary>True between BeginInit and EndInit.</summary>
-        <Browsable(False)>
-        Public ReadOnly Property IsInitializing As Boolean
-            Get
-                Return m_initializing
-            End Get
-        End Property
-
-        ''' <summary>Colour of the border; kept only.</summary>
-        Public Property BorderColor As Color = SystemColors.WindowFrame
-
-        ''' <summary>The text, as C1TextBox calls its value.</summary>
-        <Browsable(False)>
-        Public Property Value As Object
-            Get
-                Return Text
-            End Get
-            Set(value As Object)
-                Text = If(value Is Nothing, "", value.ToString())
-            End Set
-        End Property
-
-        ''' <summary>Colour scheme; kept only.</summary>
-        Public Property VisualStyle As VisualStyle = VisualStyle.Custom
-
-        ''' <summary>Base colour scheme; kept only.</summary>
-        Public Property VisualStyleBaseStyle As VisualStyle = VisualStyle.Custom
+        Public Property BorderColor As Color
+        Public Property VisualStyle As VisualStyle
+        Public Property VisualStyleBaseStyle As VisualStyle
     End Class
 
 End Namespace
