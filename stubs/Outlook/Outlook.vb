@@ -23,7 +23,6 @@ Namespace Microsoft.Office.Interop.Outlook
         olPostItem = 6
     End Enum
 
-    <System.Runtime.InteropServices.ProgId("Outlook.Application")>
     Public Class Application
         ''' <summary>Raised by DoSend before the item's own Send event.</summary>
         Public Event ItemSend(ByVal Item As Object, ByRef Cancel As Boolean)
@@ -253,14 +252,6 @@ Namespace Microsoft.Office.Interop.Outlook
             End Get
         End Property
 
-        ''' <summary>The parent folder, or the session for a store's root folder.</summary>
-        Public ReadOnly Property Parent As Object
-            Get
-                If m_parent Is Nothing Then Return m_session
-                Return m_parent
-            End Get
-        End Property
-
         Public ReadOnly Property Session As [NameSpace]
             Get
                 Return m_session
@@ -422,7 +413,6 @@ Namespace Microsoft.Office.Interop.Outlook
         End Property
 
         Public Property Subject As String = ""
-        Public Property Body As String = ""
         ''' <summary>Category names separated by ", ".</summary>
         Public Property Categories As String = ""
 
@@ -471,12 +461,6 @@ Namespace Microsoft.Office.Interop.Outlook
         Public ReadOnly Property SenderEmailAddress As String
             Get
                 Return If(Sender Is Nothing, "", Sender.Address)
-            End Get
-        End Property
-
-        Public ReadOnly Property SenderEmailType As String
-            Get
-                Return If(Sender Is Nothing, "", Sender.Type)
             End Get
         End Property
 
@@ -751,10 +735,6 @@ Namespace Microsoft.Office.Interop.Outlook
 
         Public Sub Activate()
             m_session.Application.BringToFront(Me)
-        End Sub
-
-        Public Sub Close()
-            m_session.Application.CloseWindow(Me)
         End Sub
     End Class
 
