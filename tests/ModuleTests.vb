@@ -187,7 +187,8 @@ Public Class ModuleTests
             Sub(form)
                 Dim grid As C1FlexGridClassic = form.Controls.Find("grdAddContacts", True)(0)
                 For r As Integer = 1 To grid.Rows - 1
-                    shown.Add(String.Join("|", Enumerable.Range(1, 3).Select(Function(c) grid.get_TextMatrix(r, c))))
+                    Dim row As Integer = r
+                    shown.Add(String.Join("|", Enumerable.Range(1, 3).Select(Function(c) grid.get_TextMatrix(row, c))))
                 Next
                 grid.set_TextMatrix(1, 0, "True")
                 grid.set_TextMatrix(2, 0, "False")
