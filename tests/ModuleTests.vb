@@ -214,6 +214,26 @@ Public Class ModuleTests
     End Sub
 
     <Fact>
+    Public Sub IndividualZeroWithDisplayBeforeSavingOpensTheAddContactsDialogModeless()
+        SetSetting("Individual", "0")
+        SetSetting("DisplayBeforeSaving", "1")
+        Run({"mail Inbox | from: Ann Smith <ann@x.org> | to: Bob Stone <bob@y.org>; Carl Ruiz <carl@z.org> | subject: one", "select 1"})
+        Assert.Empty(Run("button").Seen)
+        Dim form As Form = Application.OpenForms.Cast(Of Form)().Single(Function(f) f.Visible)
+        Assert.False(form.Modal)
+        CType(form.Controls.Find("grdAddContacts", True)(0), C1FlexGridClassic).set_TextMatrix(2, 0, "False")
+        Dim shown As New Answers({Press("Save"), Press("Close")})
+        Using shown
+            Press("OK")(form)
+        End Using
+        Assert.Equal({"Ann Smith <ann@x.org>"}, Contacts())
+        Assert.Equal(2, shown.Seen.Count)
+        Assert.StartsWith("dialog ""Ann Smith - Contact""", shown.Seen(0))
+        Assert.StartsWith("dialog ""Carl Ruiz - Contact""", shown.Seen(1))
+        Assert.False(form.Visible)
+    End Sub
+
+    <Fact>
     Public Sub CategoriesFollowCopyCategoriesThenDefaultCategory()
         Run({"category Clients", "category Suppliers",
              "mail Inbox | from: Ann Smith <ann@x.org> | subject: one | categories: Clients",

@@ -12,7 +12,7 @@ Public Class CommandRunner
     Public Property Explorer As Outlook.Explorer ' opened by Start
     Public Property Quit As Boolean ' set by "quit"
 
-    ''' <summary>answerDialogs: print and answer the modal dialogs (see DialogAnswerer).</summary>
+    ''' <summary>answerDialogs: print and answer the add-in's windows (see DialogAnswerer).</summary>
     Public Sub New(ByVal engine As Engine, ByVal answerDialogs As Boolean)
         Me.Engine = engine
         App = engine.olApp
@@ -44,6 +44,7 @@ Public Class CommandRunner
             Catch ex As Exception
                 Print("error: " & ex.Message)
             End Try
+            If m_answer Then DialogAnswerer.WaitForOpenForms()
         End Using
         Return m_out.ToString().TrimEnd()
     End Function

@@ -1,13 +1,14 @@
 ' Part of the example host, for scripts run headless (--answer): plays the user who answers the
-' modal dialogs the add-in opens. A WinForms timer (it ticks inside ShowDialog's message loop)
-' prints each new modal form's title and texts, then presses its AcceptButton or OK button.
+' windows the add-in opens, modal or not. A WinForms timer (it ticks inside ShowDialog's message
+' loop, and in the host's own) prints each new form's title and texts, then presses its
+' AcceptButton or OK button.
 
 Public Class DialogAnswerer
     Implements IDisposable
 
     Private ReadOnly m_timer As New Timer With {.Interval = 200}
     Private ReadOnly m_write As Action(Of String)
-    ' Ticks since each modal form was first seen.
+    ' Ticks since each form was first seen.
     Private ReadOnly m_seen As New Dictionary(Of Form, Integer)
 
     Public Sub New(ByVal write As Action(Of String))
@@ -17,7 +18,7 @@ Public Class DialogAnswerer
     End Sub
 
     Private Sub OnTick(ByVal sender As Object, ByVal e As EventArgs)
-        Dim form As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
+        Dim form As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible)
         If form Is Nothing Then Return
         If Not m_seen.ContainsKey(form) Then
             m_seen(form) = 0
@@ -71,6 +72,14 @@ Public Class DialogAnswerer
             End If
             AddTexts(c, lines)
         Next
+    End Sub
+
+    ''' <summary>Keeps messages flowing until the windows left open (opened without ShowDialog) are answered.</summary>
+    Public Shared Sub WaitForOpenForms()
+        Do While Application.OpenForms.Cast(Of Form)().Any(Function(f) f.Visible)
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
