@@ -87,10 +87,11 @@ Public Class ModuleTests
     Public Sub ExplorerButtonAddsSendersAndRecipientsOfTheSelectedMails()
         Run({"category Clients",
              "contact Contacts | name: Bob Known | email: bob@known.org",
-             "mail Inbox | from: Ann Smith <ann@x.org> | to: Bob Known <bob@known.org>; Carol Jones <carol@y.org> | subject: one | categories: Clients",
+             "mail Inbox | from: Ann Smith <ann@x.org> | to: Bob Known <bob@known.org>; Carol Jones <carol@y.org>; Dan Doe | subject: one | categories: Clients",
              "mail Inbox | from: Ann Smith <ann@x.org> | to: Carol Jones <carol@y.org> | subject: two",
              "select 1, 2"})
         Run("button", Summary())
+        ' Dan Doe has no address, so he is not added (and does not take Carol's).
         Assert.Equal({"Bob Known <bob@known.org>", "Ann Smith <ann@x.org> [Clients]", "Carol Jones <carol@y.org> [Clients]"}, Contacts())
         Assert.Equal({"2 added, 3 existed"}, Summaries)
     End Sub
@@ -155,22 +156,24 @@ Public Class ModuleTests
     <Fact>
     Public Sub ReplyAndReplyAllAreAddedOnSendWithEnableOnReplyButForwardIsNot()
         SetSetting("EnableOnSend", "0")
-        Run({"mail Inbox | from: Ann Smith <ann@x.org> | to: Me <me@x.org> | subject: one",
+        Run({"mail Inbox | from: Ann Smith <ann@x.org> | to: Gus Gray <gus@g.org> | subject: one",
              "mail Inbox | from: Carl Ruiz <carl@z.org> | to: Dora Diaz <dora@z.org> | subject: two",
              "open 1", "reply", "send"})
         Assert.Equal({"Ann Smith <ann@x.org>"}, Contacts())
+        Run({"replyall", "send"})
+        Assert.Equal({"Ann Smith <ann@x.org>", "Gus Gray <gus@g.org>"}, Contacts())
 
         Run("forward")
         App.ActiveInspector().CurrentItem.Recipients.Add("Fred Fox <fred@f.org>")
         Run("send")
         SetSetting("EnableOnReply", "0")
         Run({"reply", "send"})
-        Assert.Equal({"Ann Smith <ann@x.org>"}, Contacts())
+        Assert.Equal({"Ann Smith <ann@x.org>", "Gus Gray <gus@g.org>"}, Contacts())
 
         ' Reply All on the explorer's selection: the selection hooked the item.
         SetSetting("EnableOnReply", "1")
         Run({"goto Inbox", "select 2", "replyall", "send"})
-        Assert.Equal({"Ann Smith <ann@x.org>", "Carl Ruiz <carl@z.org>", "Dora Diaz <dora@z.org>"}, Contacts())
+        Assert.Equal({"Ann Smith <ann@x.org>", "Gus Gray <gus@g.org>", "Carl Ruiz <carl@z.org>", "Dora Diaz <dora@z.org>"}, Contacts())
     End Sub
 
     <Fact>
@@ -269,6 +272,14 @@ Public Class ModuleTests
         Run("button", Summary())
         Assert.Equal({"1 added, 6 existed"}, Summaries)
         Assert.Equal({"Ann Smith <ann1@x.org>", "Jo Smith <>", "Olga Ortiz <olga@o.org>"}, Contacts())
+
+        ' A count that is no number: ContactExists shows the error and the address counts as new.
+        SetSetting("ExclusionFolderCount", "x")
+        Run({"mail Inbox | from: Fay Fox <fay@f.org> | subject: two", "select 2"})
+        Dim broken As Answers = Run("button", Press("OK"), Summary())
+        Assert.Contains("LastLineNumber: 18", broken.Seen(0))
+        Assert.Equal({"1 added, 6 existed", "1 added, 0 existed"}, Summaries)
+        Assert.Equal("Fay Fox <fay@f.org>", Contacts().Last())
     End Sub
 
     <Fact>

@@ -599,7 +599,7 @@ ErrHandler:
         chkEnableHotkey.CheckState = GetSetting(CYSUtil.YSUtil_GetAppTitle, "AddEmailAddress", "EnableHotkey", CStr(0))
         Dim HotkeyString As String = GetSetting(CYSUtil.YSUtil_GetAppTitle, "AddEmailAddress", "HotkeyKeystroke", CStr(113))
         m_hotkeyKeystroke = CYSUtil.YSUtil_ConvertToHotkey(HotkeyString)
-        lblHotkey.Text = HotkeyString
+        lblHotkey.Text = CYSUtil.YSUtil_GetHotkeyDisplayText(m_hotkeyKeystroke)
         chkIndividual.CheckState = GetSetting(CYSUtil.YSUtil_GetAppTitle, "AddEmailAddress", "Individual", "1")
         chkDisplayBeforeSaving.CheckState = GetSetting(CYSUtil.YSUtil_GetAppTitle, "AddEmailAddress", "DisplayBeforeSaving", "0")
         m_entryId = GetSetting(CYSUtil.YSUtil_GetAppTitle, "AddEmailAddress", "AddEmailAddressFolderEntryId", "")
@@ -910,7 +910,7 @@ ErrHandler:
                     gotRecipients = GetTo(olMailItem, recipientsCol, recipientEmailAddresses, False)
                 Else
                     gotRecipients = GetFrom(olMailItem, recipientsCol, recipientEmailAddresses)
-                    gotRecipients = GetTo(olMailItem, recipientsCol, recipientEmailAddresses, False)
+                    gotRecipients = GetTo(olMailItem, recipientsCol, recipientEmailAddresses, False) Or gotRecipients
                 End If
                 If gotRecipients Then
                     lastLineNumber = 12

@@ -724,6 +724,7 @@ ErrHandler:
             If enableInspectorButton Then
                 m_engine.YSAddButtonInspector(Me, m_inspectorButtonId, 1086, "Add Email Address", False, inspector, "", "")
 
+                showHotkey = CInt(GetSetting(YSUtil_GetAppTitle(), "AddEmailAddress", "EnableHotkey", CStr(0)))
                 If showHotkey Then
                     keyValue = GetSetting(YSUtil_GetAppTitle(), "AddEmailAddress", "HotkeyKeystroke", "")
                 Else
@@ -1119,7 +1120,7 @@ ErrHandler:
                 success = AddEmailAddressShared.AddEmailAddressRoutines.GetFrom(olItem, emailFirstNames, emailAddress) 'v4.1.41
             Else 'v4.1.41
                 success = AddEmailAddressShared.AddEmailAddressRoutines.GetFrom(olItem, emailFirstNames, emailAddress) 'v4.1.41
-                success = AddEmailAddressShared.AddEmailAddressRoutines.GetTo(olItem, emailFirstNames, emailAddress, itsATo) 'v4.1.41
+                success = AddEmailAddressShared.AddEmailAddressRoutines.GetTo(olItem, emailFirstNames, emailAddress, itsATo) Or success 'v4.1.41
             End If 'v4.1.41
         End If
         checkPoint = 12

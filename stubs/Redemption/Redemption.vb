@@ -226,9 +226,10 @@ Namespace Redemption
             m_entry = entry
         End Sub
 
+        ''' <summary>An unresolved entry has no type: its empty string crosses COM as a null BSTR, Nothing.</summary>
         Public ReadOnly Property Type As String
             Get
-                Return m_entry.Type
+                Return If(m_entry.Type = "", Nothing, m_entry.Type)
             End Get
         End Property
 

@@ -105,6 +105,7 @@ Public Module AddEmailAddressRoutines
 
                 lngLastAction = 16
                 strNamedRecipientName = oNamedRecipient.Name
+                strNamedRecipientAddress = ""
 
                 lngLastAction = 18
 

@@ -228,8 +228,10 @@ err_ExitFunction:
         ' *** error trap
         tmp = "An error occurred.  LastLineNumber: " & lastLineNumber & " Reason: " & Err.Description
         YSUtil_MsgBox(tmp, , "AddEmailAddress.ContactExists")
-        tmp = itemIndex & ": TypeName: " & TypeName(myOlContactItems(itemIndex))
-        YSUtil_MsgBox(tmp, , "AddEmailAddress.ContactExists")
+        If Not myOlContactItems Is Nothing AndAlso itemIndex > 0 Then
+            tmp = itemIndex & ": TypeName: " & TypeName(myOlContactItems(itemIndex))
+            YSUtil_MsgBox(tmp, , "AddEmailAddress.ContactExists")
+        End If
 
         myOlContactItems = Nothing
         myOlNameSpace = Nothing
