@@ -214,8 +214,8 @@ ErrHandler:
     ''' failure.
     ''' </summary>
     Private Function IModuleAPI_YSSendMessage(ByRef theMessage As String) As String Implements ElnetoInterfaceEngine.IModuleAPI.YSSendMessage
-        Dim myExpAppt As Microsoft.Office.Interop.Outlook.Explorer
-        Dim thePath As String
+        Dim activeExplorer As Microsoft.Office.Interop.Outlook.Explorer
+        Dim keyValue As String
         Dim theHotkey As HookLibrary.KeyStroke
         Dim enableHotkey As Integer
         Dim enableButtonExplorer As Integer
@@ -226,8 +226,8 @@ ErrHandler:
 
         If theMessage = m_msgRefreshHotkey Then
             'restore the old hokey
-            thePath = GetSetting(YSUtil_GetAppTitle(), "AddEmailAddress", "OldKeystroke", "F5")
-            theHotkey = YSUtil_ConvertToHotkey(thePath)
+            keyValue = GetSetting(YSUtil_GetAppTitle(), "AddEmailAddress", "OldKeystroke", "F5")
+            theHotkey = YSUtil_ConvertToHotkey(keyValue)
 
             m_engine.YSRemoveHotkey(Me, theHotkey)
 
@@ -239,9 +239,9 @@ ErrHandler:
             enableHotkey = CInt(GetSetting(YSUtil_GetAppTitle(), "AddEmailAddress", "EnableHotkey", "0"))
 
             If enableHotkey Then
-                thePath = GetSetting(YSUtil_GetAppTitle(), "AddEmailAddress", "HotkeyKeystroke", CStr(Keys.F2))
-                'conver the path to a hotkey
-                theHotkey = YSUtil_ConvertToHotkey(thePath)
+                keyValue = GetSetting(YSUtil_GetAppTitle(), "AddEmailAddress", "HotkeyKeystroke", CStr(Keys.F2))
+                'convert the keystroke to a hotkey
+                theHotkey = YSUtil_ConvertToHotkey(keyValue)
                 m_engine.YSAddHotkey(Me, theHotkey)
             End If
         ElseIf theMessage = m_msgRefreshExplorerButton Then
@@ -251,9 +251,9 @@ ErrHandler:
 
             enableButtonExplorer = CInt(GetSetting(YSUtil_GetAppTitle(), "AddEmailAddress", "EnableExplorerButton", "1"))
             If enableButtonExplorer Then
-                myExpAppt = m_engine.olApp.ActiveExplorer
-                m_engine.YSAddButtonExplorer(Me, m_addInId, 1086, "Add Email Address", False, myExpAppt, "", "")
-                myExpAppt = Nothing
+                activeExplorer = m_engine.olApp.ActiveExplorer
+                m_engine.YSAddButtonExplorer(Me, m_addInId, 1086, "Add Email Address", False, activeExplorer, "", "")
+                activeExplorer = Nothing
             End If
         ElseIf theMessage = m_msgRefreshInspectorButton Then
             ' Only removes the inspector button. Inspectors opened later add it again in
@@ -280,9 +280,9 @@ ErrHandler:
         m_reply = False
         m_majorVersion = "3"
         m_listOfItemsToDelete = New ObjectModel.Collection(Of Object)
-        Dim explorerCast As Outlook.Explorer
-        explorerCast = CType(m_engine.olApp, Outlook.Application).ActiveExplorer
-        If explorerCast Is Nothing Then Exit Function
+        Dim activeExplorer As Outlook.Explorer
+        activeExplorer = m_engine.olApp.ActiveExplorer
+        If activeExplorer Is Nothing Then Exit Function
         ' Runs before the hotkey and button code, so first-run defaults exist when those settings
         ' are read.
         EnsureSettings()
@@ -298,20 +298,18 @@ ErrHandler:
         ' button here.
         If enableButtonExplorer = 1 Then
             m_engine.YSAddButtonExplorer(Me, m_addInId, 1086, "Add Email Address", False,
-                                         explorerCast, "", "")
+                                         activeExplorer, "", "")
         End If
 
         ' Language string 60 supplies the Sent Items folder name that the button handlers compare
         ' against.
         m_sentItemsFolderName = YSUtil_GetHelpForControl(m_langStrings, CStr(60))
 
-        Dim m_olNamespace As Outlook.NameSpace
+        Dim myNamespace As Outlook.NameSpace
         Dim olOutbox As Outlook.MAPIFolder
-        Dim olExplorer As Outlook.Explorer
         Dim userName As String
-        olExplorer = explorerCast
-        m_olNamespace = olExplorer.Session
-        olOutbox = m_olNamespace.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderOutbox)
+        myNamespace = activeExplorer.Session
+        olOutbox = myNamespace.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderOutbox)
         m_outboxFolderEntryId = olOutbox.EntryID
         olOutbox = Nothing
 
@@ -322,7 +320,7 @@ ErrHandler:
         theName = GetSetting(YSUtil_GetAppTitle(), "AddEmailAddress", "AddEmailAddressFolderName", "")
         If Trim(theName) = "" Then
             Dim myFolder As Microsoft.Office.Interop.Outlook.MAPIFolder
-            myFolder = m_olNamespace.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderContacts)
+            myFolder = myNamespace.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderContacts)
             If myFolder IsNot Nothing Then
                 SaveSetting(YSUtil_GetAppTitle(), "AddEmailAddress", "AddEmailAddressFolderEntryId", myFolder.EntryID)
                 SaveSetting(YSUtil_GetAppTitle(), "AddEmailAddress", "AddEmailAddressFolderStoreId", myFolder.StoreID)
@@ -338,14 +336,14 @@ ErrHandler:
         ' processes those by sender.
         If userName = "Northwind Public Agency - NPA" Then
             Dim myFolder As Microsoft.Office.Interop.Outlook.MAPIFolder
-            myFolder = m_olNamespace.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderInbox)
+            myFolder = myNamespace.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderInbox)
             m_engine.YSSubscribeToItemEvent(Me, ElnetoInterfaceEngine.EventSelectors.EventSelectorType.ItemAdd, myFolder.EntryID, myFolder.StoreID)
             WriteToLog("YSExplorerOpen", "Mapping folder " & myFolder.FullFolderPath)
             myFolder = Nothing
         End If
         'AR30011
 
-        m_olNamespace = Nothing
+        myNamespace = Nothing
 
     End Function
     ''' <summary>
@@ -468,7 +466,7 @@ ErrHandler:
                     Dim myNamespace As Outlook.NameSpace
                     Dim myRdoSession As Redemption.RDOSession
                     Dim publicBlacklistedFolder As Redemption.RDOFolder
-                    Dim mySystem As Outlook.MAPIFolder
+                    Dim myContactsFolder As Outlook.MAPIFolder
                     Dim mySystemFolder As Redemption.RDOFolder
                     Dim publicBlacklistedFolderAsExchangeFolder As Redemption.RDOFolder2
                     Dim mySystemAsExchangeFolder As Redemption.RDOFolder2
@@ -491,16 +489,16 @@ ErrHandler:
                         SaveSetting(YSUtil_GetAppTitle(), "AddEmailAddress", "CopyCategories", "0")
                         SaveSetting(YSUtil_GetAppTitle(), "AddEmailAddress", "DefaultCategory", "")
                         checkPoint = 6
-                        mySystem = myNamespace.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderContacts)
+                        myContactsFolder = myNamespace.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderContacts)
                         checkPoint = 8
-                        WriteToLog("EnsureSettings", "Contacts folder found: " & mySystem.FullFolderPath)
+                        WriteToLog("EnsureSettings", "Contacts folder found: " & myContactsFolder.FullFolderPath)
                         ' Slot 0 uses keys with a "0" suffix. The count is raised before each
                         ' slot's keys are written: 1 here, then 2 and 3 below.
                         SaveSetting(YSUtil_GetAppTitle(), "AddEmailAddress", "ExclusionFolderCount", "1")
-                        SaveSetting(YSUtil_GetAppTitle(), "AddEmailAddress", "ExclusionFolderEntryId0", mySystem.EntryID)
-                        SaveSetting(YSUtil_GetAppTitle(), "AddEmailAddress", "ExclusionFolderStoreId0", mySystem.StoreID)
-                        SaveSetting(YSUtil_GetAppTitle(), "AddEmailAddress", "ExclusionFolderName0", mySystem.Name)
-                        SaveSetting(YSUtil_GetAppTitle(), "AddEmailAddress", "ExclusionFullFolderPath0", mySystem.FullFolderPath)
+                        SaveSetting(YSUtil_GetAppTitle(), "AddEmailAddress", "ExclusionFolderEntryId0", myContactsFolder.EntryID)
+                        SaveSetting(YSUtil_GetAppTitle(), "AddEmailAddress", "ExclusionFolderStoreId0", myContactsFolder.StoreID)
+                        SaveSetting(YSUtil_GetAppTitle(), "AddEmailAddress", "ExclusionFolderName0", myContactsFolder.Name)
+                        SaveSetting(YSUtil_GetAppTitle(), "AddEmailAddress", "ExclusionFullFolderPath0", myContactsFolder.FullFolderPath)
                         checkPoint = 10
                         publicBlacklistedFolder = WalkThePath(myRdoSession, False) 'AR31034
                         If publicBlacklistedFolder Is Nothing Then
@@ -517,7 +515,7 @@ ErrHandler:
                             YSUtil_MsgBox("Error occurred.  No CHL Blacklisted Contacts Folder found, using Contacts folder", MsgBoxStyle.OkOnly, "AddEmailAddress.EnsureSettings.CHL")
                             ' After the message, the Contacts folder stands in, so slots 0 and 1
                             ' then name the same folder.
-                            publicBlacklistedFolder = mySystem
+                            publicBlacklistedFolder = myContactsFolder
                             publicBlacklistedFolderAsExchangeFolder = publicBlacklistedFolder
                         Else
                             checkPoint = 14
@@ -541,7 +539,7 @@ ErrHandler:
                             YSUtil_MsgBox("Error occurred.  No System Folder found, using Contacts folder", MsgBoxStyle.OkOnly, "AddEmailAddress.EnsureSettings.CHL")
                             ' Same fallback as for slot 1. The Contacts folder then becomes slot 2
                             ' and also the target folder.
-                            mySystemFolder = mySystem
+                            mySystemFolder = myContactsFolder
                             mySystemAsExchangeFolder = mySystemFolder
                         Else
                             checkPoint = 14
@@ -597,7 +595,7 @@ ErrHandler:
         'AR31034
         Dim checkPoint As Integer = 0
         Dim Foundit As Redemption.RDOFolder = Nothing
-        Dim foundItAsRDOFolder2 As Object
+        Dim rootPublicFoldersObject As Object
         Dim message As String
         On Error GoTo ErrHandler
         WalkThePath = Nothing
@@ -623,14 +621,14 @@ ErrHandler:
             Exit Function
         End If
         ' FolderPath is read late-bound through an Object reference.
-        foundItAsRDOFolder2 = rootPublicFolders
-        WriteToLog("EnsureSettings", "Public Folders found: " & foundItAsRDOFolder2.FolderPath)
+        rootPublicFoldersObject = rootPublicFolders
+        WriteToLog("EnsureSettings", "Public Folders found: " & rootPublicFoldersObject.FolderPath)
         checkPoint = 14
-        Dim rDOFolders As Redemption.RDOFolders
+        Dim publicFolders As Redemption.RDOFolders
 
         'Let's list public folders
-        rDOFolders = rootPublicFolders.Folders
-        If rDOFolders Is Nothing Then
+        publicFolders = rootPublicFolders.Folders
+        If publicFolders Is Nothing Then
             message = "Error occurred at line " & CStr(checkPoint) & ".  No Public Folders found"
             YSUtil_MsgBox(message, MsgBoxStyle.OkOnly, "AddEmailAddress.EnsureSettings.CHL")
             Exit Function
@@ -638,18 +636,18 @@ ErrHandler:
 
         Dim mySystemFolder As Redemption.RDOFolder
         checkPoint = 16
-        mySystemFolder = rDOFolders.Find("System")
+        mySystemFolder = publicFolders.Find("System")
         If mySystemFolder Is Nothing Then
             message = "Error occurred at line " & CStr(checkPoint) & ".  No System Folder found"
             YSUtil_MsgBox(message, MsgBoxStyle.OkOnly, "AddEmailAddress.EnsureSettings.CHL")
             Exit Function
         End If
-        Dim myRegisteredFolder As Object = mySystemFolder
-        WriteToLog("EnsureSettings", "Public 'System' Folder found: " & myRegisteredFolder.FolderPath)
+        Dim mySystemFolderObject As Object = mySystemFolder
+        WriteToLog("EnsureSettings", "Public 'System' Folder found: " & mySystemFolderObject.FolderPath)
         checkPoint = 18
         ' Returning here skips the blacklisted-contacts lookup.
         If returnSystemFolderOnly Then Return mySystemFolder
-        Foundit = rDOFolders.Find("CHL Blacklisted Contacts")
+        Foundit = publicFolders.Find("CHL Blacklisted Contacts")
         Return Foundit
 ' WalkThePath was set to Nothing on entry, so this error path returns Nothing.
 ErrHandler:
@@ -932,9 +930,9 @@ ErrHandler:
     ''' A new CLog is created for each message.
     ''' </summary>
     Private Sub WriteToLog(ByRef functionName As String, ByRef msg As String)
-        Dim m_log As New ElnetoShared.CLog
-        m_log.SaveMessage("AddEmailAddress", functionName, msg, False)
-        m_log = Nothing
+        Dim myLog As New ElnetoShared.CLog
+        myLog.SaveMessage("AddEmailAddress", functionName, msg, False)
+        myLog = Nothing
     End Sub
 #End Region
 
@@ -948,7 +946,7 @@ ErrHandler:
         Dim myFolder As Microsoft.Office.Interop.Outlook.MAPIFolder
         Dim currentSelection As Outlook.Selection
         Dim i As Integer
-        Dim explorerCast As Outlook.Explorer
+        Dim activeExplorer As Outlook.Explorer
         Dim totalNew As Integer
         Dim totalExists As Integer
         Dim myItem As Object
@@ -957,16 +955,16 @@ ErrHandler:
         Dim displayBeforeSaving As Integer
 
         On Error GoTo ErrHandler
-        explorerCast = CType(m_engine.olApp, Outlook.Application).ActiveExplorer
-        If explorerCast.CurrentFolder.Items.Count = 0 Then
+        activeExplorer = m_engine.olApp.ActiveExplorer
+        If activeExplorer.CurrentFolder.Items.Count = 0 Then
             MsgBox(YSUtil_GetHelpForControl(m_langStrings, CStr(67)), MsgBoxStyle.MsgBoxSetForeground, "Add Email Address")
         Else
-            currentSelection = explorerCast.Selection
+            currentSelection = activeExplorer.Selection
             If currentSelection.Count = 0 Then
                 MsgBox(YSUtil_GetHelpForControl(m_langStrings, CStr(67)), MsgBoxStyle.MsgBoxSetForeground, "Add Email Address")
             Else
                 theKey = "ExplorerButton"
-                myFolder = explorerCast.CurrentFolder
+                myFolder = activeExplorer.CurrentFolder
                 ' Items from a folder whose name matches the Sent Items name are processed by
                 ' recipients only.
                 If myFolder.Name = m_sentItemsFolderName Then
@@ -1018,11 +1016,11 @@ ErrHandler:
     ''' Drafts when an inspector next closes.
     ''' </summary>
     Private Sub InspectorButtonClick()
-        Dim inspectorCast As Outlook.Inspector
+        Dim activeInspector As Outlook.Inspector
         Dim totalAdded As Integer
         Dim totalExists As Integer
         On Error GoTo ErrHandler
-        inspectorCast = CType(m_engine.olApp, Outlook.Application).ActiveInspector
+        activeInspector = m_engine.olApp.ActiveInspector
         Dim theKey As String
 
         Dim myItem As Object
@@ -1030,8 +1028,8 @@ ErrHandler:
         Dim myFolder As Microsoft.Office.Interop.Outlook.MAPIFolder
         Dim sendResults As Boolean
 
-        If inspectorCast IsNot Nothing Then
-            myItem = inspectorCast.CurrentItem
+        If activeInspector IsNot Nothing Then
+            myItem = activeInspector.CurrentItem
 
             If OutlookTypeName(myItem) = "MailItem" Or OutlookTypeName(myItem) = "MeetingItem" Then
                 theKey = "InspectorButton"
@@ -1066,7 +1064,7 @@ ErrHandler:
             End If
         End If
         myItem = Nothing
-        inspectorCast = Nothing
+        activeInspector = Nothing
         m_addedNewCount = 0 'AR31524
         m_addedExistsCount = 0 'AR31524
 
@@ -1244,7 +1242,7 @@ ErrHandler:
     ''' </summary>
     Private Function GetContactFolder() As Microsoft.Office.Interop.Outlook.MAPIFolder
         On Error GoTo ErrHandler
-        Dim m_olNamespace As Microsoft.Office.Interop.Outlook.NameSpace
+        Dim myNamespace As Microsoft.Office.Interop.Outlook.NameSpace
         Dim theFolder As Microsoft.Office.Interop.Outlook.MAPIFolder
         Dim theFolderEntryId As String
         Dim storeId As String
@@ -1256,9 +1254,9 @@ ErrHandler:
             theFolder = m_engine.YSGetFolder(theFolderEntryId, storeId)
         End If
         If theFolder Is Nothing Then
-            m_olNamespace = CType(m_engine.olApp, Microsoft.Office.Interop.Outlook.Application).GetNamespace("MAPI")
-            theFolder = m_olNamespace.GetDefaultFolder(Microsoft.Office.Interop.Outlook.OlDefaultFolders.olFolderContacts)
-            m_olNamespace = Nothing
+            myNamespace = m_engine.olApp.GetNamespace("MAPI")
+            theFolder = myNamespace.GetDefaultFolder(Microsoft.Office.Interop.Outlook.OlDefaultFolders.olFolderContacts)
+            myNamespace = Nothing
             WriteToLog("GetContactFolder", "User contact folder not found")
         Else
             WriteToLog("GetContactFolder", "User contact folder name: " & theFolder.Name) 'AR29172 'v4.5 GH AR28345
@@ -1604,7 +1602,6 @@ ErrHandler:
     ''' </summary>
     Private Function MapMailItem(ByRef olInsp As Outlook.Inspector) As Boolean
         On Error GoTo ErrHandler
-        Dim success As Boolean = False
 
         If m_olMailItem1 Is Nothing Then
             m_olMailItem1 = CType(olInsp.CurrentItem, Outlook.MailItem)
@@ -1658,7 +1655,6 @@ ErrHandler:
     ''' </summary>
     Private Function MapPostItem(ByRef olInsp As Outlook.Inspector) As Boolean
         On Error GoTo ErrHandler
-        Dim success As Boolean = False
         If m_olPostItem1 Is Nothing Then
             m_olPostItem1 = CType(olInsp.CurrentItem, Outlook.PostItem)
         Else
@@ -1711,7 +1707,6 @@ ErrHandler:
     ''' </summary>
     Private Function MapMeetingItem(ByRef olInsp As Outlook.Inspector) As Boolean
         On Error GoTo ErrHandler
-        Dim success As Boolean = False
         If m_olMeetingItem1 Is Nothing Then
             m_olMeetingItem1 = CType(olInsp.CurrentItem, Outlook.MeetingItem)
         Else
@@ -1764,7 +1759,6 @@ ErrHandler:
     ''' </summary>
     Private Function MapReportItem(ByRef olInsp As Outlook.Inspector) As Boolean
         On Error GoTo ErrHandler
-        Dim success As Boolean = False
         If m_olReportItem1 Is Nothing Then
             m_olReportItem1 = CType(olInsp.CurrentItem, Outlook.ReportItem)
         Else
@@ -3420,12 +3414,12 @@ ErrHandler:
     ''' <summary>
     ''' Resolves FullPath in a Redemption session and compares the folder's entry and store ids with
     ''' myFolder. Returns True only when both ids already match. When the path resolves to a folder
-    ''' with other ids, myFolder takes those ids and FitIt is set True, but the result is still
-    ''' False. Callers therefore have to read FitIt to see the update. An empty or unresolved path
+    ''' with other ids, myFolder takes those ids and FixedIt is set True, but the result is still
+    ''' False. Callers therefore have to read FixedIt to see the update. An empty or unresolved path
     ''' shows the "missing" messages and returns False. olApp defaults to Nothing; then the first
     ''' call raises and the error path runs.
     ''' </summary>
-    Public Function CheckAndFixFolder(ByRef myFolder As ElnetoShared.CFolder, ByRef FitIt As Boolean, ByVal FullPath As String, Optional ByVal olApp As Microsoft.Office.Interop.Outlook.Application = Nothing) As Boolean
+    Public Function CheckAndFixFolder(ByRef myFolder As ElnetoShared.CFolder, ByRef FixedIt As Boolean, ByVal FullPath As String, Optional ByVal olApp As Microsoft.Office.Interop.Outlook.Application = Nothing) As Boolean
         On Error GoTo ErrHandler
         Dim myNamespace As Outlook.NameSpace
         Dim myRdoSession As Redemption.RDOSession
@@ -3449,7 +3443,7 @@ ErrHandler:
                     YSUtil_MsgBox("Folder " & FullPath & " fixed.", MsgBoxResult.Ok, "AddEmailAddress.CheckAndFixFolder")
                     myFolder.EntryId = exchangePublicFolder.EntryID
                     myFolder.StoreId = exchangePublicFolder.StoreID
-                    FitIt = True
+                    FixedIt = True
                 End If
             End If
         Else

@@ -339,12 +339,12 @@ Public Class ModuleTests
         Dim path As String = "\\Personal Folders\Contacts"
         Dim module1 As New AddEmailAddress.CAddEmailAddress()
         Dim stale As New ElnetoShared.CFolder With {.Name = "Contacts", .EntryId = "stale", .StoreId = "stale"}
-        Dim fitIt As Boolean, otherFit As Boolean, fixedResult As Boolean, foundResult As Boolean, missingResult As Boolean = True
+        Dim fixedIt As Boolean, otherFixed As Boolean, fixedResult As Boolean, foundResult As Boolean, missingResult As Boolean = True
         Dim same As New ElnetoShared.CFolder With {.Name = "Contacts", .EntryId = contacts.EntryID, .StoreId = contacts.StoreID}
         Using answers As New Answers(New Action(Of Form)() {})
-            fixedResult = module1.CheckAndFixFolder(stale, fitIt, path, App)
-            foundResult = module1.CheckAndFixFolder(same, otherFit, path, App)
-            missingResult = module1.CheckAndFixFolder(New ElnetoShared.CFolder, otherFit, "\\Personal Folders\Gone", App)
+            fixedResult = module1.CheckAndFixFolder(stale, fixedIt, path, App)
+            foundResult = module1.CheckAndFixFolder(same, otherFixed, path, App)
+            missingResult = module1.CheckAndFixFolder(New ElnetoShared.CFolder, otherFixed, "\\Personal Folders\Gone", App)
             Assert.Equal(4, answers.Seen.Count)
             Assert.Contains("Folder " & path & " fixed.", answers.Seen(0))
             Assert.Contains("Folder " & path & " found.", answers.Seen(1))
@@ -352,11 +352,11 @@ Public Class ModuleTests
             Assert.Contains("Folder \\Personal Folders\Gone missing.", answers.Seen(3))
         End Using
         Assert.False(fixedResult)
-        Assert.True(fitIt)
+        Assert.True(fixedIt)
         Assert.Equal({contacts.EntryID, contacts.StoreID}, {stale.EntryId, stale.StoreId})
         Assert.True(foundResult)
         Assert.False(missingResult)
-        Assert.False(otherFit)
+        Assert.False(otherFixed)
     End Sub
 
     <Fact>
