@@ -358,7 +358,7 @@ Imports ElnetoInterfaceEngine
         olFolder = oMAPI.PickFolder()
         If Not olFolder Is Nothing Then
             ' Does the folder accept contacts?
-            If olFolder.DefaultItemType <> 2 Then
+            If olFolder.DefaultItemType <> Microsoft.Office.Interop.Outlook.OlItemType.olContactItem Then
                 MsgBox("Warning: This folder will not accept contacts, and cannot be used." & vbCrLf & "Please select another one.", vbMsgBoxSetForeground Or vbOKOnly, "AddEmailAddress.PickFolder")
             Else
                 ' Held in members until Apply writes them. GetContactFolder and ScanNow read only
@@ -378,7 +378,7 @@ Imports ElnetoInterfaceEngine
         Exit Sub
 
 ErrHandler:
-        CYSUtil.YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, 0, "AddEmailAddress.cmdStoreContactsFolder")
+        CYSUtil.YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxStyle.OkOnly, "AddEmailAddress.cmdStoreContactsFolder")
         Err.Clear()
         Exit Sub
     End Sub
@@ -400,7 +400,7 @@ ErrHandler:
         Exit Sub
 
 ErrHandler:
-        CYSUtil.YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, 0, "AddEmailAddress.cmdScanNow_Click")
+        CYSUtil.YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxStyle.OkOnly, "AddEmailAddress.cmdScanNow_Click")
         Err.Clear()
         Exit Sub
     End Sub
@@ -515,8 +515,8 @@ ErrHandler:
     End Property
 
     Public Sub Apply() Implements ElnetoInterfaceEngine.IModulePropAPI.Apply
-        Dim hotkeys As ElnetoInterfaceEngine.IEngineAPI
-        Dim oldHotkeyEnableOption As String
+        Dim engine As ElnetoInterfaceEngine.IEngineAPI
+        Dim oldHotkeyKeystroke As String
         Dim oldEnableInspectorButton As Integer
         Dim oldEnableExplorerButton As Integer
         Dim oldEnableHotkey As Integer
@@ -544,7 +544,7 @@ ErrHandler:
             SaveSetting(CYSUtil.YSUtil_GetAppTitle, "AddEmailAddress", "DefaultCategory", cboDefaultCategory.Text)
         End If
 
-        hotkeys = m_host.engine
+        engine = m_host.engine
         ' Each old value is read before it is overwritten, so the refresh messages below go out
         ' only for settings that changed. The defaults match those in LoadValues (1, 1, 0), so a
         ' never-saved setting compares as its default. Option Strict Off converts the stored
@@ -554,7 +554,7 @@ ErrHandler:
         oldEnableExplorerButton = GetSetting(CYSUtil.YSUtil_GetAppTitle(), "AddEmailAddress", "EnableExplorerButton", CStr(1))
         SaveSetting(CYSUtil.YSUtil_GetAppTitle(), "AddEmailAddress", "EnableExplorerButton", CStr(chkEnableExplorerButton.CheckState))
         oldEnableHotkey = GetSetting(CYSUtil.YSUtil_GetAppTitle(), "AddEmailAddress", "EnableHotkey", CStr(0))
-        oldHotkeyEnableOption = GetSetting(CYSUtil.YSUtil_GetAppTitle(), "AddEmailAddress", "HotkeyKeystroke", "")
+        oldHotkeyKeystroke = GetSetting(CYSUtil.YSUtil_GetAppTitle(), "AddEmailAddress", "HotkeyKeystroke", "")
         SaveSetting(CYSUtil.YSUtil_GetAppTitle(), "AddEmailAddress", "EnableHotkey", CStr(chkEnableHotkey.CheckState))
 
         ' m_hotkeyKeystroke is set only by LoadValues or the hotkey picker, so Apply needs
@@ -565,20 +565,20 @@ ErrHandler:
         ' A change to either the enable flag or the keystroke triggers RefreshHotkey. The previous
         ' keystroke is written under m_oldHotkeyKeystroke before the message is sent, so it is
         ' already stored when the message is handled.
-        If oldEnableHotkey <> chkEnableHotkey.CheckState Or oldHotkeyEnableOption <> keystrokeString Then
-            SaveSetting(CYSUtil.YSUtil_GetAppTitle(), "AddEmailAddress", m_oldHotkeyKeystroke, oldHotkeyEnableOption)
-            hotkeys.YSSendMessageToModule("AddEmailAddress", m_msgRefreshHotkey)
+        If oldEnableHotkey <> chkEnableHotkey.CheckState Or oldHotkeyKeystroke <> keystrokeString Then
+            SaveSetting(CYSUtil.YSUtil_GetAppTitle(), "AddEmailAddress", m_oldHotkeyKeystroke, oldHotkeyKeystroke)
+            engine.YSSendMessageToModule("AddEmailAddress", m_msgRefreshHotkey)
         End If
 
         If oldEnableExplorerButton <> chkEnableExplorerButton.CheckState Then
-            hotkeys.YSSendMessageToModule("AddEmailAddress", m_msgRefreshExplorerButton)
+            engine.YSSendMessageToModule("AddEmailAddress", m_msgRefreshExplorerButton)
         End If
 
         If oldEnableInspectorButton <> chkEnableInspectorButton.CheckState Then
-            hotkeys.YSSendMessageToModule("AddEmailAddress", m_msgRefreshInspectorButton)
+            engine.YSSendMessageToModule("AddEmailAddress", m_msgRefreshInspectorButton)
         End If
 
-        hotkeys = Nothing
+        engine = Nothing
 
         m_isDirty = False
     End Sub
@@ -597,7 +597,7 @@ ErrHandler:
         chkEnableInspectorButton.CheckState = GetSetting(CYSUtil.YSUtil_GetAppTitle, "AddEmailAddress", "EnableInspectorButton", "1")
         chkEnableExplorerButton.CheckState = GetSetting(CYSUtil.YSUtil_GetAppTitle, "AddEmailAddress", "EnableExplorerButton", "1")
         chkEnableHotkey.CheckState = GetSetting(CYSUtil.YSUtil_GetAppTitle, "AddEmailAddress", "EnableHotkey", CStr(0))
-        Dim HotkeyString As String = GetSetting(CYSUtil.YSUtil_GetAppTitle, "AddEmailAddress", "HotkeyKeystroke", CStr(113))
+        Dim HotkeyString As String = GetSetting(CYSUtil.YSUtil_GetAppTitle, "AddEmailAddress", "HotkeyKeystroke", CStr(System.Windows.Forms.Keys.F2))
         m_hotkeyKeystroke = CYSUtil.YSUtil_ConvertToHotkey(HotkeyString)
         lblHotkey.Text = CYSUtil.YSUtil_GetHotkeyDisplayText(m_hotkeyKeystroke)
         chkIndividual.CheckState = GetSetting(CYSUtil.YSUtil_GetAppTitle, "AddEmailAddress", "Individual", "1")
@@ -704,7 +704,7 @@ ErrHandler:
         Dim folderCount As Integer
         Dim folderPath As String
         Dim i As Short, folderName As String, folderEntryId As String, folderStoreId As String
-        Dim delimiter1 As Integer
+        Dim sentItemsPosition As Integer
         Dim isSentItems As Boolean
         Dim recipientContactFolder As Microsoft.Office.Interop.Outlook.MAPIFolder
         Dim logger As CLog
@@ -752,12 +752,12 @@ ErrHandler:
                         folderPath = engine.YSFolderPath(olFolder)
                         logger.SaveMessage("AddEmailAddress", "ScanNow", "Folder: " & folderPath, False)
                         ' Determine if this is the sent items folder
-                        delimiter1 = InStr(1, folderPath, "Sent Items")
+                        sentItemsPosition = InStr(1, folderPath, "Sent Items")
                         ' InStr returns the 1-based position of the match, or 0 when there is
                         ' none. Any folder whose path contains "Sent Items", subfolders included,
                         ' is scanned for recipients only; a match at position 12 gives 12, which
                         ' counts as True.
-                        If delimiter1 Then
+                        If sentItemsPosition Then
                             isSentItems = True
                         Else
                             isSentItems = False
@@ -800,7 +800,7 @@ ErrHandler:
         Exit Sub
 
 ErrHandler:
-        CYSUtil.YSUtil_MsgBox("Error occurred during processing at line number " & CStr(debugCalledFromLine) & ".  Reason: " & Err.Description, 0, "")
+        CYSUtil.YSUtil_MsgBox("Error occurred during processing at line number " & CStr(debugCalledFromLine) & ".  Reason: " & Err.Description, MsgBoxStyle.OkOnly, "")
         oApp = Nothing
         Exit Sub
     End Sub
@@ -846,7 +846,7 @@ ErrHandler:
         Exit Function
 
 ErrHandler:
-        CYSUtil.YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, 0, "AddEmailAddress.GetContactFolder")
+        CYSUtil.YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxStyle.OkOnly, "AddEmailAddress.GetContactFolder")
         Exit Function
 
     End Function
@@ -901,16 +901,16 @@ ErrHandler:
             lastLineNumber = 40
             ' Only MailItem entries are read; other item types still advance the progress bar.
             If (CYSUtil.OutlookTypeName(olMailItem) = "MailItem") Then
-                Dim recipientsCol As New Collection(Of Object)
+                Dim recipientNames As New Collection(Of Object)
                 Dim recipientEmailAddresses As New Collection(Of Object)
                 Dim gotRecipients As Boolean
                 ' In Sent Items only the recipients are read. Elsewhere, GetFrom and GetTo both
                 ' fill the same two collections.
                 If isSentItems Then
-                    gotRecipients = GetTo(olMailItem, recipientsCol, recipientEmailAddresses, False)
+                    gotRecipients = GetTo(olMailItem, recipientNames, recipientEmailAddresses, False)
                 Else
-                    gotRecipients = GetFrom(olMailItem, recipientsCol, recipientEmailAddresses)
-                    gotRecipients = GetTo(olMailItem, recipientsCol, recipientEmailAddresses, False) Or gotRecipients
+                    gotRecipients = GetFrom(olMailItem, recipientNames, recipientEmailAddresses)
+                    gotRecipients = GetTo(olMailItem, recipientNames, recipientEmailAddresses, False) Or gotRecipients
                 End If
                 If gotRecipients Then
                     lastLineNumber = 12
@@ -924,19 +924,19 @@ ErrHandler:
                             lastLineNumber = 18
                             ' Only entries with no existing contact are kept. The two collections
                             ' stay index-aligned, so item i of each refers to the same entry.
-                            If Not contactInfo.ContactExists(olApp, recipientsCol(i), recipientEmailAddresses(i), "3") Then
+                            If Not contactInfo.ContactExists(olApp, recipientNames(i), recipientEmailAddresses(i), "3") Then
                                 lastLineNumber = 20
-                                addresses.Add(recipientsCol(i))
+                                names.Add(recipientNames(i))
                                 lastLineNumber = 22
-                                names.Add(recipientEmailAddresses(i))
+                                addresses.Add(recipientEmailAddresses(i))
                             End If
                         Next
                         olApp = Nothing
-                        If addresses.Count > 0 Then
+                        If names.Count > 0 Then
                             lastLineNumber = 36
-                            For i As Integer = 0 To addresses.Count - 1
+                            For i As Integer = 0 To names.Count - 1
                                 lastLineNumber = 38
-                                Dim ret As Boolean = AddContact(recipientContactFolder, addresses(i), names(i), olMailItem.categories)
+                                Dim ret As Boolean = AddContact(recipientContactFolder, names(i), addresses(i), olMailItem.categories)
                                 If ret Then
                                     recipientsAddedCount += 1
                                 End If
@@ -973,7 +973,7 @@ ErrHandler:
 ' Reached only on error, because the success path returns first. Exit Function leaves the result
 ' False. This message shows even when suppressMessages is True.
 ErrHandler:
-        CYSUtil.YSUtil_MsgBox("Error during scan of " & olFolder.Name & ".  LastLineNumber: " & CStr(lastLineNumber) & "; Reason: " & Err.Description, 0, "")
+        CYSUtil.YSUtil_MsgBox("Error during scan of " & olFolder.Name & ".  LastLineNumber: " & CStr(lastLineNumber) & "; Reason: " & Err.Description, MsgBoxStyle.OkOnly, "")
         Exit Function
     End Function
 #End Region
