@@ -112,11 +112,11 @@ Friend Class frmAddContacts
 
         ' set the column width for the fullname
         grdAddContacts.ColumnCollection(2).Width = 125
-        grdAddContacts.ColumnCollection(2).DataType = System.Type.GetType("System.String")
+        grdAddContacts.ColumnCollection(2).DataType = GetType(String)
         grdAddContacts.ColumnCollection(2).Caption = "File As"
 
         ' set the column width for the email address
-        grdAddContacts.ColumnCollection(3).DataType = System.Type.GetType("System.String")
+        grdAddContacts.ColumnCollection(3).DataType = GetType(String)
         grdAddContacts.ColumnCollection(3).Caption = "Email Address"
 
         Exit Sub
@@ -201,7 +201,7 @@ ErrHandler:
                 If rowCategories = "" Then
                     rowCategories = m_categories
                 End If
-                Dim success As Boolean = AddEmailAddressShared.AddEmailAddressRoutines.AddContact(m_contactFolder, fileAs, emailAddress, rowCategories)
+                AddEmailAddressShared.AddEmailAddressRoutines.AddContact(m_contactFolder, fileAs, emailAddress, rowCategories)
             Else
                 AddEmailAddressShared.AddEmailAddressRoutines.WriteToLog("AddIndividualContacts", "User declined to save contact " & emailAddress & " as " & fileAs)
             End If

@@ -38,7 +38,7 @@ Public Class CContactInfo
 
         Dim exclusionFolderCount As Integer
         Dim i As Integer
-        Dim folderID1 As String
+        Dim contactFolderId As String
         Dim storeID As String
         Dim myExclusionFolder As Outlook.MAPIFolder
         Dim tmp As String
@@ -65,21 +65,21 @@ Public Class CContactInfo
         myOlNameSpace = olApp.GetNamespace("MAPI")
 
         ' *** get the configured folder
-        folderID1 = GetSetting(YSUtil_GetAppTitle(), "AddEmailAddress", "AddEmailAddressFolderEntryId", "")
+        contactFolderId = GetSetting(YSUtil_GetAppTitle(), "AddEmailAddress", "AddEmailAddressFolderEntryId", "")
         storeID = GetSetting(YSUtil_GetAppTitle(), "AddEmailAddress", "AddEmailAddressFolderStoreId", "")
 
         ' With no folder saved in the settings, only the exclusion folders are searched.
-        If folderID1 <> "" Then
+        If contactFolderId <> "" Then
             ' *** the following line generates an error if the item returned is a Nothing
             On Error Resume Next
 
             ' *** now get the folder
-            myFolder = myOlNameSpace.GetFolderFromID(folderID1, storeID)
+            myFolder = myOlNameSpace.GetFolderFromID(contactFolderId, storeID)
             ' GetFolderFromID fails on a stale or foreign store id, and On Error Resume Next
             ' leaves myFolder as Nothing; the retry omits the store id.
             If myFolder Is Nothing Then
                 Err.Clear()
-                myFolder = myOlNameSpace.GetFolderFromID(folderID1, Missing.Value)
+                myFolder = myOlNameSpace.GetFolderFromID(contactFolderId, Missing.Value)
             End If
 
             ' *** set up to trap errors again
@@ -280,7 +280,6 @@ err_ExitFunction:
         Dim hasMoreRecords As Boolean
         Dim pos As Integer
         Dim tmp As String
-        Dim code As String
         Dim lastLineNumber As Integer = 2
 
         ' An empty folder returns 0 without touching the table, and it also guards the item(1)
@@ -369,9 +368,7 @@ err_ExitFunction:
                     ' matches the full name "Joanne Smith" at position 3.
                     pos = InStr(1, rowBuffer(0), displayName, CompareMethod.Text)
                     If pos > 0 Then
-                        code = "FindContact"
-                        tmp = "Fullname matched: " & displayName & " and " & rowBuffer(0)
-                        WriteToLog(code, tmp)
+                        WriteToLog("FindContact", "Fullname matched: " & displayName & " and " & rowBuffer(0))
                         ' Later checks in the same row overwrite res: a row matching both an email
                         ' column and FileAs returns 1, because FileAs is checked last.
                         res = 1
@@ -382,9 +379,7 @@ err_ExitFunction:
                 If TypeName(rowBuffer(1)) <> "Error" Then
                     pos = InStr(1, rowBuffer(1), emailAddress, CompareMethod.Text)
                     If pos > 0 Then
-                        tmp = "FindContact"
-                        code = "Email1Address matched: " & emailAddress & " and " & rowBuffer(1)
-                        WriteToLog(tmp, code)
+                        WriteToLog("FindContact", "Email1Address matched: " & emailAddress & " and " & rowBuffer(1))
                         res = 2
                         hasMoreRecords = False
                     End If
@@ -393,9 +388,7 @@ err_ExitFunction:
                 If TypeName(rowBuffer(2)) <> "Error" Then
                     pos = InStr(1, rowBuffer(2), emailAddress, CompareMethod.Text)
                     If pos > 0 Then
-                        code = "FindContact"
-                        tmp = "Email2Address matched: " & emailAddress & " and " & rowBuffer(2)
-                        WriteToLog(code, tmp)
+                        WriteToLog("FindContact", "Email2Address matched: " & emailAddress & " and " & rowBuffer(2))
                         res = 2
                         hasMoreRecords = False
                     End If
@@ -404,9 +397,7 @@ err_ExitFunction:
                 If TypeName(rowBuffer(3)) <> "Error" Then
                     pos = InStr(1, rowBuffer(3), emailAddress, CompareMethod.Text)
                     If pos > 0 Then
-                        tmp = "FindContact"
-                        code = "Email3Address matched: " & emailAddress & " and " & rowBuffer(3)
-                        WriteToLog(tmp, code)
+                        WriteToLog("FindContact", "Email3Address matched: " & emailAddress & " and " & rowBuffer(3))
                         res = 2
                         hasMoreRecords = False
                     End If
@@ -415,9 +406,7 @@ err_ExitFunction:
                 If TypeName(rowBuffer(4)) <> "Error" Then
                     pos = InStr(1, rowBuffer(4), displayName, CompareMethod.Text)
                     If pos > 0 Then
-                        code = "FindContact"
-                        tmp = "FileAs matched: " & displayName & " and " & rowBuffer(4)
-                        WriteToLog(code, tmp)
+                        WriteToLog("FindContact", "FileAs matched: " & displayName & " and " & rowBuffer(4))
                         res = 1
                         hasMoreRecords = False
                     End If
